@@ -27,11 +27,11 @@ Public Class SetupForm
         SaveToDisk("MTM.exe", Path.Combine(folder, "MTM.exe"))
         SaveToDisk("Uninstall.exe", Path.Combine(folder, "Uninstall.exe"))
         Dim shell As Object = CreateObject("Shell.Application")
+        Dim target As Shell32.Folder = shell.NameSpace(folder)
         For Each zipName As String In {"Assets.zip", "Tiles.zip"}
             Dim zipPath As String = Path.Combine(folder, zipName)
             SaveToDisk(zipName, zipPath)
             Dim zip As Shell32.Folder = shell.NameSpace(zipPath)
-            Dim target As Shell32.Folder = shell.NameSpace(folder)
             target.CopyHere(zip.Items, 4 Or 16)
             File.Delete(zipPath)
         Next
