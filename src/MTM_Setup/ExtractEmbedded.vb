@@ -12,7 +12,7 @@ Module ExtractEmbedded
     ''' Tells the shell that file associations changed (SHCNE_ASSOCCHANGED) so icons refresh. Flag 0
     ''' means both item arguments must be zero.
     ''' </summary>
-    Sub EXP()
+    Sub NotifyAssociationsChanged()
         SHChangeNotify(&H8000000, 0, 0, 0)
     End Sub
 

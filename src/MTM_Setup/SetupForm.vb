@@ -35,7 +35,7 @@ Public Class SetupForm
             target.CopyHere(zip.Items, 4 Or 16)
             File.Delete(zipPath)
         Next
-        EXP()
+        NotifyAssociationsChanged()
     End Sub
 End Class
 End Namespace
